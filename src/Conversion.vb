@@ -1121,6 +1121,7 @@ Public Class Conversion
                                                 System.IO.Directory.Move(oldFP, newFP)
                                                 Common.logMessage("Rename successful")
                                             End If
+                                            strTemp = newFP
                                         Catch ex As Exception
                                             Common.logMessage("Unable to rename: " & u.EndsWith(folderParent, "\") & projectFolder & " to " & u.EndsWith(folderParent, "\") & newFolderName & ". Message: " & ex.Message)
                                         End Try
