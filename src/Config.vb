@@ -112,6 +112,7 @@ Public Class Config
                     ' Stored encrypted and decrypted on load. This must pair with the Encrypt call
                     ' in saveConfig.
                     Case "webdbpassword" : webDBPassword = u.Decrypt(getAppSetting(s), True)
+                    Case "webdbencryptconnectionstring" : webDBEncryptConnectionString = getAppSetting(s, False)
                     Case "filepath" : filePath = getAppSetting(s)
                     Case "logpath" : logPath = getAppSetting(s)
                     Case "temppath" : tempPath = getAppSetting(s)

@@ -61,8 +61,8 @@ Public Class DORLEMEXInterface
             Next
 
             ' The body always carries three fields: the method name, the serialized body
-            ' parameters and the auth token.
-            Dim post As String = "m=" & methodName & "&params=" & SerializeASObject(parms) & "&a=" & auth
+            ' parameters, URL-encoded like any form value, and the auth token.
+            Dim post As String = "m=" & methodName & "&params=" & Uri.EscapeDataString(SerializeASObject(parms)) & "&a=" & auth
             Return u.httpPostXML(qsString, post, 180000, "POST", "application/x-www-form-urlencoded; charset=UTF-8")
         End Function
 
@@ -118,6 +118,15 @@ Public Class DORLEMEXInterface
 
     Public Sub New(config As Config)
         Me.config = config
+        connect()
+    End Sub
+
+    ''' <summary>
+    ''' Picks the mode and the website URL from the config's current settings. Main calls it again
+    ''' after each save.
+    ''' </summary>
+    Public Sub connect()
+        wj = Nothing
         ' A non-empty connection string selects direct database access. Otherwise every call goes
         ' through the web service. The connection string must not be Nothing.
         If config.connectionString.Length > 0 Then

@@ -55,6 +55,7 @@ Public Class Main
             txtWebDBDatabase.Text = .webDBDatabase
             txtWebDBUserID.Text = .webDBUserID
             txtWebDBPassword.Text = .webDBPassword
+            chkDBEncryptConnectionString.Checked = .webDBEncryptConnectionString
             txtFilePath.Text = .filePath
             ' Tag keeps the loaded file path as the baseline textFilePath_TextChanged compares
             ' against.
@@ -253,6 +254,9 @@ Public Class Main
                 .indexingServer = txtIndexingServer.Text
                 .indexingCatalog = txtIndexingCatalog.Text
                 .indexingPath = txtIndexingPath.Text
+
+                ' The runs and Test Connection use the connection settings just typed.
+                DORLEMEX.connect()
 
                 ' isDirty is cleared only when saveConfig reports success, so a failed write still
                 ' triggers the unsaved-changes prompt on close.
