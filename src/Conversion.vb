@@ -150,6 +150,7 @@ Public Class Conversion
             'All companies
             If allCompanyPW() = False Then
                 Common.showMsgBox("Invalid password", MsgBoxStyle.OkOnly, "WebDAV Configuration")
+                inConversion = False
                 Return
             End If
             ' DORLEMEX.init is called before getCompanies, and again per company inside the loop,

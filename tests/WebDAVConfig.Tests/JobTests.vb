@@ -115,6 +115,7 @@ Public Class JobTests
             Assert.Equal("WebDAV Configuration: Invalid password", dialogs.Shown.Last)
         End Using
         Assert.False(Directory.Exists(config.filePath))
+        Assert.False(conversion.inConversion)
 
         Using New Dialogs("Yes", "OK:password_placeholder")
             conversion.startConversion()
