@@ -218,11 +218,11 @@ Public Class Config
         Try
             setAppSetting(webConfig, "WMJURL", webURL)
             Dim subFolderName As String = ""
-            ' Keeps only the text after the last backslash, so "C:\inetpub\dav" gives "dav". A
-            ' path with no backslash is kept whole, because LastIndexOf returns -1.
+            ' Keeps only the text after the last backslash, so "C:\inetpub\dav" and "C:\inetpub\dav\"
+            ' give "dav". A path with no backslash is kept whole, because LastIndexOf returns -1.
             If subFolderPath.Length > 0 Then
-                Dim index As Integer = subFolderPath.LastIndexOf("\")
-                If index < subFolderPath.Length Then subFolderName = subFolderPath.Substring(index + 1)
+                Dim index As Integer = subFolderPath.TrimEnd("\"c).LastIndexOf("\")
+                If index < subFolderPath.Length Then subFolderName = subFolderPath.TrimEnd("\"c).Substring(index + 1)
             End If
             setAppSetting(webConfig, "SubFolderPath", subFolderName)
             ' The server's flag has the opposite meaning, so the value is negated.

@@ -132,7 +132,7 @@ Public Class Main
 
             ' A hidden box is also unchecked, so a sub folder setup always saves checkForUpdates
             ' as False.
-            If chkCheckForUpdates.Visible = False Then chkCheckForUpdates.Checked = False
+            If txtSubFolderPath.Text.Length > 0 Then chkCheckForUpdates.Checked = False
 
             txtAttPath.Enabled = Not chkUseDefaultAttPath.Checked
             btnAttPathBrowse.Enabled = Not chkUseDefaultAttPath.Checked
@@ -378,7 +378,7 @@ Public Class Main
         If isDirty Then
             ' Answering No discards the edits and closes.
             If Common.showMsgBox("You have configuration changes that have not been saved." + vbCrLf + "Do you want to save changes before closing?", MsgBoxStyle.YesNo, "WebDAV Configuration") = MsgBoxResult.Yes Then
-                save()
+                If Not save() Then Exit Sub
             End If
         End If
         Me.Close()
@@ -475,7 +475,7 @@ Public Class Main
                     End If
                     ' The run reads its settings from config, so the form is written first even
                     ' when it is not dirty.
-                    save(False) 'SAVE THE CONFIG WITHOUT PROMPTING THAT IT SAVED CORRECTLY
+                    If Not save(False) Then Exit Sub 'SAVE THE CONFIG WITHOUT PROMPTING THAT IT SAVED CORRECTLY
                     'START THE CONVERSION
                     btnBeginConversion.Text = "Stop Conversion"
                     .startConversion()
@@ -618,7 +618,7 @@ Public Class Main
                             Exit Sub
                         End If
                     End If
-                    save(False) 'SAVE THE CONFIG WITHOUT PROMPTING THAT IT SAVED CORRECTLY
+                    If Not save(False) Then Exit Sub 'SAVE THE CONFIG WITHOUT PROMPTING THAT IT SAVED CORRECTLY
                     'START THE VERIFY PROCESS
                     btnVerifyNames.Text = "Stop Verify Process"
                     .startVerify()
@@ -651,7 +651,7 @@ Public Class Main
                             Exit Sub
                         End If
                     End If
-                    save(False) 'SAVE THE CONFIG WITHOUT PROMPTING THAT IT SAVED CORRECTLY
+                    If Not save(False) Then Exit Sub 'SAVE THE CONFIG WITHOUT PROMPTING THAT IT SAVED CORRECTLY
                     'START THE ATTACHMENT SIZE PROCESS
                     btnSetAttSize.Text = "Stop Attachment Sizes"
                     .startSetAttSize()
@@ -686,8 +686,8 @@ Public Class Main
         End If
         If Common.showMsgBox(confirmMsg, MsgBoxStyle.YesNo, "WebDAV Configuration") = MsgBoxResult.Yes Then
             conversion.renameProjectFolderToProjectNumName(renameCompanyKey)
+            MsgBox("Project folder rename is complete")
         End If
-        MsgBox("Project folder rename is complete")
     End Sub
 
 

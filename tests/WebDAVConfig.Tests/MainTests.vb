@@ -65,6 +65,22 @@ Public Class MainTests
         Assert.False(File.Exists(Path.Combine(Folder, "Web.config")))
         Assert.Equal("dav", Setting(Path.Combine(subFolder, "Web.config"), "SubFolderPath"))
         Assert.Equal("True", Setting(Path.Combine(subFolder, "Web.config"), "SkipUpdateCheck"))
+        window.txtSubFolderPath.Text &= "\"
+        Using New Dialogs
+            window.btnSave.PerformClick()
+        End Using
+        Assert.Equal("dav", Setting(Path.Combine(subFolder, "Web.config"), "SubFolderPath"))
+    End Sub
+
+    ''' <summary>
+    ''' Load runs before the window shows, so the update check must not be read as hidden then.
+    ''' </summary>
+    <Fact>
+    Public Sub UpdateCheckKeepsItsSavedValueAtLoad()
+        Assert.True(New Config With {.webURL = "http://site/", .checkForUpdates = True}.saveConfig())
+        Restart()
+        GetType(Main).GetMethod("Main_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, {window, EventArgs.Empty})
+        Assert.True(window.chkCheckForUpdates.Checked)
     End Sub
 
     <Fact>
@@ -76,6 +92,26 @@ Public Class MainTests
             Assert.Contains("You must have either a URL to the website or a valid database connection", dialogs.Shown(0))
         End Using
         Assert.False(File.Exists(Path.Combine(Folder, "Web.config")))
+    End Sub
+
+    ''' <summary>
+    ''' When the form fails to save, the runs do not start and Cancel keeps the window open.
+    ''' </summary>
+    <Fact>
+    Public Sub AFailedSaveStopsWhatFollowsIt()
+        window.Show()
+        window.tabMain.TabPages.Add(window.tabConvert)
+        window.tabMain.SelectedTab = window.tabConvert
+        fillRequired("http://localhost:9/")
+        window.txtFilePath.Text = ""
+        For Each button In {window.btnBeginConversion, window.btnVerifyNames, window.btnSetAttSize, window.btnCancel}
+            Using dialogs As New Dialogs("Yes")
+                button.PerformClick()
+                Assert.Equal(2, dialogs.Shown.Count)
+                Assert.StartsWith("Configuration Errors: File Storage Path is required", dialogs.Shown(1))
+            End Using
+        Next
+        Assert.True(window.Visible)
     End Sub
 
     ''' <summary>
