@@ -157,7 +157,7 @@ Public Class Conversion
             ' so calls in the loop act on that company.
             DORLEMEX.init(-318)
             carray = DORLEMEX.getCompanies(0)
-            companies = New ArrayList(carray)
+            companies = If(carray Is Nothing, Nothing, New ArrayList(carray))
         End If
         If companies Is Nothing = False Then
             Dim total As Integer = companies.Count
@@ -651,7 +651,7 @@ Public Class Conversion
             'All companies
             DORLEMEX.init(-318)
             companyArray = DORLEMEX.getCompanies(1)
-            companies = New ArrayList(companyArray)
+            companies = If(companyArray Is Nothing, Nothing, New ArrayList(companyArray))
         End If
         If companies Is Nothing = False Then
             count = 0
@@ -762,7 +762,7 @@ Public Class Conversion
             'All companies
             DORLEMEX.init(-318)
             companyArray = DORLEMEX.getCompanies(1)
-            companies = New ArrayList(companyArray)
+            companies = If(companyArray Is Nothing, Nothing, New ArrayList(companyArray))
         End If
         Dim companyKey As Long
 
@@ -889,16 +889,16 @@ Public Class Conversion
                             'If the clientFormat has changed, handle client renaming here
                             Select Case .clientFormat
                                 Case "Client ID-Name"
-                                    ' Splits at every separator, and only the first two parts are
-                                    ' used. "C1 - North" in the " - " format gives ID "C1" and
-                                    ' name "North". A name without the separator leaves clientID
-                                    ' and clientName blank.
-                                    arrFolder = clientFolder.Split(CChar("-"))
+                                    ' Splits at the first separator only, so the name keeps any
+                                    ' later ones. "C1 - North - East" in the " - " format gives ID
+                                    ' "C1" and name "North - East". A name without the separator
+                                    ' leaves clientID and clientName blank.
+                                    arrFolder = clientFolder.Split(New Char() {"-"c}, 2)
                                 Case "Client ID Name"
-                                    arrFolder = clientFolder.Split(CChar(" "))
+                                    arrFolder = clientFolder.Split(New Char() {" "c}, 2)
                                 Case "Client ID - Name"
                                     Dim r As New Text.RegularExpressions.Regex(" - ")
-                                    arrFolder = r.Split(clientFolder)
+                                    arrFolder = r.Split(clientFolder, 2)
                             End Select
                             ' With an unrecognized clientFormat arrFolder is never assigned, and
                             ' the ID and name stay blank.
@@ -1032,10 +1032,13 @@ Public Class Conversion
                     active = False
                     With config
                         If .projectFolder = "Project Number and Name" Then
+                            Dim separator As String = " - "
                             Select Case .projectFormat
                                 Case "Project Number-Name"
+                                    separator = "-"
                                     arrFolder = projectFolder.Split(CChar("-"))
                                 Case "Project Number Name"
+                                    separator = " "
                                     arrFolder = projectFolder.Split(CChar(" "))
                                 Case "Project Number - Name"
                                     Dim r As New Text.RegularExpressions.Regex(" - ")
@@ -1045,14 +1048,14 @@ Public Class Conversion
                                 If arrFolder.Length >= 2 Then
                                     projectNumber = arrFolder(0)
                                     projectName = arrFolder(1)
-                                    ' Parts after the second are always rejoined with " - ". "P100
-                                    ' - Tower - East" in the " - " format gives number "P100" and
-                                    ' name "Tower - East".
+                                    ' Parts after the second are rejoined with the format's
+                                    ' separator. "P100-Tower-East" in the "-" format gives number
+                                    ' "P100" and name "Tower-East".
                                     If arrFolder.Length > 2 Then
                                         'Projects can contain hyphens in project names. Put them back together again.
                                         Common.logMessage("Project Name contains hyphen. Appending on the rest of the project name")
                                         For i As Integer = 2 To arrFolder.Length - 1
-                                            projectName &= " - " & arrFolder(i)
+                                            projectName &= separator & arrFolder(i)
                                         Next
                                         Common.logMessage("Project Name with hyphens appended back on: " & projectName)
                                     End If
@@ -1230,7 +1233,7 @@ Public Class Conversion
         Dim idx1 As Integer = fileName.IndexOf("..")
         If idx1 < 0 Then Return fileName
         'find all dots 
-        Dim idx2 As Integer = idx1 + 1
+        Dim idx2 As Integer = fileName.Length
         For x As Integer = idx1 To fileName.Length - 1
             If fileName.Substring(x, 1) <> "." Then
                 idx2 = x
@@ -1263,7 +1266,7 @@ Public Class Conversion
             'All companies
             DORLEMEX.init(-318)
             companyArray = DORLEMEX.getCompanies(1)
-            companies = New ArrayList(companyArray)
+            companies = If(companyArray Is Nothing, Nothing, New ArrayList(companyArray))
         End If
         If companies Is Nothing = False Then
             For Each item In companies

@@ -177,7 +177,7 @@ Public Class DORLEMEXInterface
             wj.clearParams()
             wj.addParam("usingWebDav", usingWebDav)
             Dim companiesResult As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getConversionCompanies")
-            If Not companiesResult Is Nothing Then
+            If Not companiesResult Is Nothing AndAlso CType(companiesResult, Hashtable)("data") IsNot Nothing Then
                 If CType(companiesResult, Hashtable)("data")("table") IsNot Nothing Then Return CType(companiesResult, Hashtable)("data")("table")
             End If
             ' Web mode returns Nothing when the response has no table.
@@ -500,7 +500,7 @@ Public Class DORLEMEXInterface
         Else
             wj.clearParams()
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getAttList")
-            If Not result Is Nothing Then
+            If Not result Is Nothing AndAlso CType(result, Hashtable)("data") IsNot Nothing Then
                 If CType(result, Hashtable)("data")("table") IsNot Nothing Then Return CType(result, Hashtable)("data")("table")
             End If
             ' An empty array is returned, not Nothing, when the service gives no result.

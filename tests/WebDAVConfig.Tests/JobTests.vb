@@ -123,6 +123,15 @@ Public Class JobTests
         ' Company 200 already uses WebDAV and 300 is locked.
         Assert.Equal(1, conversion.totalCompanies)
         Assert.True(File.Exists(onDisk("100", "active", "C1", "P100", "Drawings", "plan.pdf")))
+
+        ' With the website out of reach there are no companies, and the run ends.
+        config.webURL = "http://localhost:9/"
+        DORLEMEX.connect()
+        Using New Dialogs("Yes", "OK:password_placeholder")
+            conversion.startConversion()
+        End Using
+        Assert.Equal(0, conversion.totalCompanies)
+        Assert.False(conversion.inConversion)
     End Sub
 
     <Fact>
@@ -209,6 +218,24 @@ Public Class JobTests
         Assert.True(File.Exists(onDisk("attachments", "Project_10_2020_1_1", "Q_and_A  1 .txt")))
         Assert.Equal("Q_and_A  1 .txt", CStr(service.Row(100, "attachments", "AttachmentKey", 16)("FileName")))
         Assert.False(conversion.inVerify)
+    End Sub
+
+    ''' <summary>
+    ''' Names that hold the separator themselves match their safe names, so they stay.
+    ''' </summary>
+    <Fact>
+    Public Sub VerifyKeepsNamesThatHoldTheSeparator()
+        config.clientFolder = Config.CLIENT_FOLDER_ID_NAME
+        config.clientFormat = Config.CLIENT_FORMAT_SPACE
+        config.projectFolder = Config.PROJECT_FOLDER_NUMBER_NAME
+        config.projectFormat = Config.PROJECT_FORMAT_SPACE
+        Dim project As String = onDisk("archive", "C1 North _and_ Sons", "P200 Old Yard")
+        Directory.CreateDirectory(project)
+        File.WriteAllText(Path.Combine(project, "a.txt"), "")
+
+        conversion.startVerify()
+
+        Assert.True(File.Exists(Path.Combine(project, "a.txt")))
     End Sub
 
     <Fact>
