@@ -71,10 +71,9 @@ Partial Public Class Utilities
     ''' </summary>
     Public Sub WriteToFile(sPath As String, sText As String)
 
-        Dim sWrite As New StreamWriter(sPath)
-
-        sWrite.Write(sText)
-        sWrite.Close()
+        Using sWrite As New StreamWriter(sPath)
+            sWrite.Write(sText)
+        End Using
 
     End Sub
 
@@ -146,7 +145,7 @@ Partial Public Class Utilities
 
     Public Function BuildLink(ByVal sPageName As String, ByVal sQS As String, Optional ByVal AddCheckDirty As Boolean = False) As String
 
-        Dim sLink As String
+        Dim sLink As String = sPageName
 
         If Len(sQS) > 0 Then
             sLink = sPageName + "?" + EncryptQS(sQS)
@@ -348,7 +347,7 @@ Partial Public Class Utilities
 
             While Not IsNothing(sLine)
                 sLine = oReader.ReadLine
-                sb.Append(sLine + vbCrLf)
+                If Not IsNothing(sLine) Then sb.Append(sLine + vbCrLf)
             End While
 
             oReader.Close()
@@ -1022,7 +1021,7 @@ Partial Public Class Utilities
             If sErrMsg.Length > 0 Then
             End If
             Return sOverride
-        ElseIf CLng(sValue) > 999999999999999999 Then ' 999,999,999,999,999,999
+        ElseIf CDbl(sValue) > 999999999999999999 OrElse CDec(sValue) > 999999999999999999 Then ' 999,999,999,999,999,999
             If sErrMsg.Length > 0 Then
             End If
             Return sOverride

@@ -155,6 +155,9 @@ Public Class WJsonSerializer
                 Case JsonToken.StartObject
                     al.Add(dObj(reader))
 
+                Case JsonToken.StartArray
+                    al.Add(dArr(reader))
+
                 Case JsonToken.String
                     al.Add(reader.Value())
 
@@ -352,7 +355,7 @@ Public Class WJsonSerializer
                     ' IsNumeric also passes numeric strings such as "12", which are then written
                     ' unquoted.
                     If IsNumeric(row(col.ColumnName)) Then
-                        o &= row(col.ColumnName)
+                        o &= Convert.ToString(row(col.ColumnName), Globalization.CultureInfo.InvariantCulture)
                     Else
                         o &= "'" & u.JSSafe(row(col.ColumnName), False) & "'"
                     End If

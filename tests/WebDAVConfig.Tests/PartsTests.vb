@@ -40,6 +40,33 @@ Public Class PartsTests
     End Sub
 
     ''' <summary>
+    ''' Arrays inside arrays stay whole, and numbers are written with a dot in any culture.
+    ''' </summary>
+    <Fact>
+    Public Sub JsonKeepsNestedArraysAndWritesNumbersInAnyCulture()
+        Dim ser As New WJsonSerializer
+        Dim o As Hashtable = ser.DeserializeObject("{a: [[1, 2], 3], b: 4}")
+        Assert.Equal(2, o("a").Length)
+        Assert.Equal(2, o("a")(0).Length)
+        Assert.Equal(3L, o("a")(1))
+        Dim table As New DataTable
+        table.Columns.Add("Qty", GetType(Double))
+        table.Rows.Add(1.5)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal("Qty=1.5", ser.SerializeField(table.Rows(0), "Qty"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LinkWithoutQueryStringGoesToThePage()
+        Assert.Equal("javascript:checkDirty('page.aspx');", New Utilities().BuildLink("page.aspx", "", True))
+    End Sub
+
+    ''' <summary>
     ''' Hex for the stored password and the service token, Base64 otherwise; blank stays blank.
     ''' </summary>
     <Fact>
