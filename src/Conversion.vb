@@ -118,7 +118,7 @@ Public Class Conversion
         Dim companies As ArrayList
         Dim company As ASObject
         Dim companyKey As Long
-        Dim carray As Array
+        Dim companyArray As Array
 
         Common.logMessage("Beginning Conversion")
 
@@ -156,8 +156,8 @@ Public Class Conversion
             ' DORLEMEX.init is called before getCompanies, and again per company inside the loop,
             ' so calls in the loop act on that company.
             DORLEMEX.init(-318)
-            carray = DORLEMEX.getCompanies(0)
-            companies = If(carray Is Nothing, Nothing, New ArrayList(carray))
+            companyArray = DORLEMEX.getCompanies(0)
+            companies = If(companyArray Is Nothing, Nothing, New ArrayList(companyArray))
         End If
         If companies Is Nothing = False Then
             Dim total As Integer = companies.Count
@@ -333,7 +333,7 @@ Public Class Conversion
                     If index >= 0 AndAlso index < fileName.Length Then
                         pathExt = fileName.Substring(index)
                     End If
-                    Dim oldAttPath As String = u.EndsWith(config.oldDAPath, "\") & DORLEMEX.companyKey & "\Attachments\" & u.OverrideBlank(item.item("AttachmentKey"), 0, "").ToString & pathExt
+                    Dim oldAttPath As String = u.EndsWith(config.oldDAPath, "\") & DORLEMEX.companyKey & "\Attachments\" & attKey.ToString & pathExt
                     Common.logMessage("Old Path: " & oldAttPath & "; New Path: " & filePath)
                     System.IO.File.Copy(oldAttPath, filePath, True)
                     ' Only the folder name, not the full path, is stored, and an empty message
@@ -866,12 +866,12 @@ Public Class Conversion
         Dim clientName As String
         Dim clientID As String
         Dim client As ASObject
-        Dim active As Boolean
+        Dim needsRename As Boolean
         Dim arrFolder() As String
         Dim newClientID As String
         Dim newClientName As String
         Dim newFolderName As String
-        Dim strTemp As String
+        Dim clientPath As String
 
         Try
             Dim clientFolders() As String = Directory.GetDirectories(folderParent)
@@ -882,8 +882,8 @@ Public Class Conversion
                     clientFolder = clientFolder.Substring(folderParent.Length + 1)
                     clientID = ""
                     clientName = ""
-                    strTemp = u.EndsWith(folderParent, "\") & clientFolder
-                    active = False
+                    clientPath = u.EndsWith(folderParent, "\") & clientFolder
+                    needsRename = False
                     With config
                         If .clientFolder = "Client ID and Name" Then
                             'If the clientFormat has changed, handle client renaming here
@@ -927,20 +927,19 @@ Public Class Conversion
                             If newClientID.Length > 0 Then
                                 If clientID.Trim.ToLower <> newClientID.Trim.ToLower Then
                                     Common.logMessage("Old client ID: " & clientID & "; New client ID: " & newClientID)
-                                    active = True
+                                    needsRename = True
                                 End If
-                                If active = False Then
+                                If needsRename = False Then
                                     If .clientFolder = "Client ID and Name" Then
                                         If clientName.Trim.ToLower <> newClientName.Trim.ToLower Then
                                             Common.logMessage("Old client name: " & clientName & "; New client name: " & newClientName)
-                                            active = True
+                                            needsRename = True
                                         End If
                                     End If
                                 End If
-                                ' active here is True when the ID or name differs from the safe
-                                ' names, trimmed and compared case-insensitively. It decides
-                                ' whether the folder is renamed.
-                                If active = True Then
+                                ' needsRename is True when the ID or name differs from the safe
+                                ' names, trimmed and compared case-insensitively.
+                                If needsRename = True Then
                                     'client needs to be renamed
                                     newFolderName = newClientID
                                     If .clientFolder = "Client ID and Name" Then
@@ -986,9 +985,9 @@ Public Class Conversion
                                                 Common.logMessage("Rename successful")
                                             End If
                                             ' Project verification then runs in the renamed or
-                                            ' merged folder. If any step throws, strTemp keeps the
+                                            ' merged folder. If any step throws, clientPath keeps the
                                             ' old path.
-                                            strTemp = newFP
+                                            clientPath = newFP
                                         Catch ex As Exception
                                             Common.logMessage("Unable to rename: " & u.EndsWith(folderParent, "\") & clientFolder & " to " & u.EndsWith(folderParent, "\") & newFolderName & ". Message: " & ex.Message)
                                         End Try
@@ -1000,7 +999,7 @@ Public Class Conversion
                             Common.logMessage("Client not found: " & clientID)
                         End If
                         'recurse into ProjectFolders
-                        verifyProjectFolders(strTemp)
+                        verifyProjectFolders(clientPath)
                     End With
                 End If
             Next
@@ -1013,12 +1012,12 @@ Public Class Conversion
         Dim projectNumber As String
         Dim projectName As String
         Dim project As ASObject
-        Dim active As Boolean
+        Dim needsRename As Boolean
         Dim arrFolder() As String
         Dim newProjectNumber As String
         Dim newProjectName As String
         Dim newFolderName As String
-        Dim strTemp As String
+        Dim projectPath As String
         Try
             Dim projectFolders() As String = Directory.GetDirectories(folderParent)
             For Each projectFolder As String In projectFolders
@@ -1028,18 +1027,18 @@ Public Class Conversion
                     setVerifyProgress("Project Folder Name: " & projectFolder)
                     projectNumber = ""
                     projectName = ""
-                    strTemp = u.EndsWith(folderParent, "\") & projectFolder
-                    active = False
+                    projectPath = u.EndsWith(folderParent, "\") & projectFolder
+                    needsRename = False
                     With config
                         If .projectFolder = "Project Number and Name" Then
                             Dim separator As String = " - "
                             Select Case .projectFormat
                                 Case "Project Number-Name"
                                     separator = "-"
-                                    arrFolder = projectFolder.Split(CChar("-"))
+                                    arrFolder = projectFolder.Split("-"c)
                                 Case "Project Number Name"
                                     separator = " "
-                                    arrFolder = projectFolder.Split(CChar(" "))
+                                    arrFolder = projectFolder.Split(" "c)
                                 Case "Project Number - Name"
                                     Dim r As New Text.RegularExpressions.Regex(" - ")
                                     arrFolder = r.Split(projectFolder)
@@ -1079,17 +1078,17 @@ Public Class Conversion
                             If newProjectNumber.Length > 0 Then
                                 If projectNumber.Trim.ToLower <> newProjectNumber.Trim.ToLower Then
                                     Common.logMessage("Old project number: " & projectNumber & "; New project number: " & newProjectNumber)
-                                    active = True
+                                    needsRename = True
                                 End If
-                                If active = False Then
+                                If needsRename = False Then
                                     If .projectFolder = "Project Number and Name" Then
                                         If projectName.Trim.ToLower <> newProjectName.Trim.ToLower Then
                                             Common.logMessage("Old project name: " & projectName & "; New project name: " & newProjectName)
-                                            active = True
+                                            needsRename = True
                                         End If
                                     End If
                                 End If
-                                If active = True Then
+                                If needsRename = True Then
                                     'project needs to be renamed
                                     newFolderName = newProjectNumber
                                     If .projectFolder = "Project Number and Name" Then
@@ -1125,7 +1124,7 @@ Public Class Conversion
                                                 System.IO.Directory.Move(oldFP, newFP)
                                                 Common.logMessage("Rename successful")
                                             End If
-                                            strTemp = newFP
+                                            projectPath = newFP
                                         Catch ex As Exception
                                             Common.logMessage("Unable to rename: " & u.EndsWith(folderParent, "\") & projectFolder & " to " & u.EndsWith(folderParent, "\") & newFolderName & ". Message: " & ex.Message)
                                         End Try
@@ -1136,9 +1135,9 @@ Public Class Conversion
                             Common.logMessage("Project not found: " & projectNumber)
                         End If
                     End With
-                    ' Runs whether or not the project folder was renamed. strTemp holds the new
+                    ' Runs whether or not the project folder was renamed. projectPath holds the new
                     ' path only after a successful rename.
-                    verifyProjectFiles(strTemp)
+                    verifyProjectFiles(projectPath)
                 End If
             Next
         Catch ex As Exception
@@ -1154,14 +1153,14 @@ Public Class Conversion
             'first, rename the base folder chain
             Try
                 Dim di As DirectoryInfo = New DirectoryInfo(folderParent)
-                Dim str As String = di.Name
+                Dim folderName As String = di.Name
                 ' A folder is renamed when its name contains & % * : # or starts with a space.
                 ' This mapping differs from safeFileName: "R&D" becomes "R and D", and the result
                 ' is trimmed. A failed rename is ignored, and the pass continues under the old
                 ' path.
-                If str.IndexOf("&") >= 0 Or str.IndexOf("%") >= 0 Or str.IndexOf("*") >= 0 Or str.IndexOf(":") >= 0 Or str.IndexOf("#") >= 0 Or str.IndexOf(" ") = 0 Then
-                    Common.logMessage("About to rename folder: " & str)
-                    Dim newFolderPath As String = u.EndsWith(di.Parent.FullName, "\") & str.Replace("&", " and ").Replace("%", " percent ").Replace("*", "-").Replace(":", " ").Replace("#", " ").Trim
+                If folderName.IndexOf("&") >= 0 Or folderName.IndexOf("%") >= 0 Or folderName.IndexOf("*") >= 0 Or folderName.IndexOf(":") >= 0 Or folderName.IndexOf("#") >= 0 Or folderName.IndexOf(" ") = 0 Then
+                    Common.logMessage("About to rename folder: " & folderName)
+                    Dim newFolderPath As String = u.EndsWith(di.Parent.FullName, "\") & folderName.Replace("&", " and ").Replace("%", " percent ").Replace("*", "-").Replace(":", " ").Replace("#", " ").Trim
                     System.IO.Directory.Move(di.FullName, newFolderPath)
                     folderParent = newFolderPath
                 End If
