@@ -29,20 +29,17 @@ Public Class DORLEMEXInterface
         ''' an earlier request out of the next one.
         ''' </summary>
         Public Sub clearParams()
-            qs = Nothing
             qs = New com.TheSilentGroup.Fluorine.ASObject
-
-            parms = Nothing
             parms = New com.TheSilentGroup.Fluorine.ASObject
         End Sub
 
         Public Sub addQSParam(paramName As String, value As Object)
             ' A repeated parameter name overwrites the earlier value.
-            CType(qs, Hashtable)(paramName) = u.OverrideBlank(value)
+            qs(paramName) = u.OverrideBlank(value)
         End Sub
 
         Public Sub addParam(paramName As String, value As Object)
-            CType(parms, Hashtable)(paramName) = u.OverrideBlank(value)
+            parms(paramName) = u.OverrideBlank(value)
         End Sub
 
         Public Function exec(methodName As String) As com.TheSilentGroup.Fluorine.ASObject
@@ -148,7 +145,7 @@ Public Class DORLEMEXInterface
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("testConnection")
             ' Success means the response has a non-blank "success" field. An empty string is
             ' returned on success, otherwise an error text or the exception message.
-            Return IIf(u.OverrideBlank(CType(result, Hashtable)("success")).Length > 0, "", "Error connecting")
+            Return IIf(u.OverrideBlank(result("success")).Length > 0, "", "Error connecting")
         Catch ex As Exception
             Return ex.Message
         End Try
@@ -177,8 +174,8 @@ Public Class DORLEMEXInterface
             wj.clearParams()
             wj.addParam("usingWebDav", usingWebDav)
             Dim companiesResult As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getConversionCompanies")
-            If Not companiesResult Is Nothing AndAlso CType(companiesResult, Hashtable)("data") IsNot Nothing Then
-                If CType(companiesResult, Hashtable)("data")("table") IsNot Nothing Then Return CType(companiesResult, Hashtable)("data")("table")
+            If Not companiesResult Is Nothing AndAlso companiesResult("data") IsNot Nothing Then
+                If companiesResult("data")("table") IsNot Nothing Then Return companiesResult("data")("table")
             End If
             ' Web mode returns Nothing when the response has no table.
             Return Nothing
@@ -207,13 +204,13 @@ Public Class DORLEMEXInterface
                 Else
                     wj.clearParams()
                     Dim conversionData As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getConversionData")
-                    If Not conversionData Is Nothing AndAlso CType(conversionData, Hashtable)("data") IsNot Nothing Then
-                        If CType(conversionData, Hashtable)("data")("folders") IsNot Nothing Then .setFolders(CType(conversionData, Hashtable)("data")("folders"))
-                        If CType(conversionData, Hashtable)("data")("security") IsNot Nothing Then .security = CType(conversionData, Hashtable)("data")("security")
-                        If CType(conversionData, Hashtable)("data")("files") IsNot Nothing Then .files = CType(conversionData, Hashtable)("data")("files")
+                    If Not conversionData Is Nothing AndAlso conversionData("data") IsNot Nothing Then
+                        If conversionData("data")("folders") IsNot Nothing Then .setFolders(conversionData("data")("folders"))
+                        If conversionData("data")("security") IsNot Nothing Then .security = conversionData("data")("security")
+                        If conversionData("data")("files") IsNot Nothing Then .files = conversionData("data")("files")
                         ' ATTACHMENT_FOLDER is "attachments", which is also the response key for
                         ' attachment rows.
-                        If CType(conversionData, Hashtable)("data")(ATTACHMENT_FOLDER) IsNot Nothing Then .attachments = CType(conversionData, Hashtable)("data")(ATTACHMENT_FOLDER)
+                        If conversionData("data")(ATTACHMENT_FOLDER) IsNot Nothing Then .attachments = conversionData("data")(ATTACHMENT_FOLDER)
                     End If
                 End If
             End With
@@ -235,8 +232,8 @@ Public Class DORLEMEXInterface
             wj.clearParams()
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getProjects")
             If Not result Is Nothing Then
-                If CType(result, Hashtable)("data") IsNot Nothing Then
-                    If CType(result, Hashtable)("data")("table") IsNot Nothing Then p = CType(result, Hashtable)("data")("table")
+                If result("data") IsNot Nothing Then
+                    If result("data")("table") IsNot Nothing Then p = result("data")("table")
                 End If
             End If
         End If
@@ -458,8 +455,8 @@ Public Class DORLEMEXInterface
             wj.addParam("ownerCompanyKey", _companyKey)
             wj.addParam("clientID", clientID)
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getSafeClientNames")
-            If Not result Is Nothing AndAlso CType(result, Hashtable)("clientRow") IsNot Nothing Then
-                Return CType(result, Hashtable)("clientRow")
+            If Not result Is Nothing AndAlso result("clientRow") IsNot Nothing Then
+                Return result("clientRow")
             End If
         End If
 
@@ -483,8 +480,8 @@ Public Class DORLEMEXInterface
             wj.addParam("companyKey", _companyKey)
             wj.addParam("projectNumber", projectNumber)
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getSafeProjectNames")
-            If Not result Is Nothing AndAlso CType(result, Hashtable)("projectRow") IsNot Nothing Then
-                Return CType(result, Hashtable)("projectRow")
+            If Not result Is Nothing AndAlso result("projectRow") IsNot Nothing Then
+                Return result("projectRow")
             End If
         End If
 
@@ -500,8 +497,8 @@ Public Class DORLEMEXInterface
         Else
             wj.clearParams()
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("getAttList")
-            If Not result Is Nothing AndAlso CType(result, Hashtable)("data") IsNot Nothing Then
-                If CType(result, Hashtable)("data")("table") IsNot Nothing Then Return CType(result, Hashtable)("data")("table")
+            If Not result Is Nothing AndAlso result("data") IsNot Nothing Then
+                If result("data")("table") IsNot Nothing Then Return result("data")("table")
             End If
             ' An empty array is returned, not Nothing, when the service gives no result.
             Dim al As New ArrayList
@@ -551,7 +548,7 @@ Public Class DORLEMEXInterface
             wj.addParam("dateAdded", dateAdded)
             Dim result As com.TheSilentGroup.Fluorine.ASObject = wj.exec("setAttSize")
             If Not result Is Nothing Then
-                Return u.OverrideBlank(CType(result, Hashtable)("attExists"), True)
+                Return u.OverrideBlank(result("attExists"), True)
             End If
             ' With no response the attachment is likewise assumed to exist.
             Return True

@@ -57,7 +57,7 @@ Public Class Main
             txtWebDBPassword.Text = .webDBPassword
             chkDBEncryptConnectionString.Checked = .webDBEncryptConnectionString
             txtFilePath.Text = .filePath
-            ' Tag keeps the loaded file path as the baseline textFilePath_TextChanged compares
+            ' Tag keeps the loaded file path as the baseline txtFilePath_TextChanged compares
             ' against.
             txtFilePath.Tag = .filePath
             txtLogPath.Text = .logPath
@@ -219,7 +219,7 @@ Public Class Main
                 .webDBDatabase = txtWebDBDatabase.Text
                 .webDBUserID = txtWebDBUserID.Text
                 .webDBPassword = txtWebDBPassword.Text
-                .webDBEncryptConnectionString = u.DBBool(chkDBEncryptConnectionString.Checked)
+                .webDBEncryptConnectionString = chkDBEncryptConnectionString.Checked
 
                 .filePath = txtFilePath.Text
                 .logPath = txtLogPath.Text
@@ -411,7 +411,7 @@ Public Class Main
     ''' built from it, the log path moves with the new file path; a log path typed elsewhere is
     ''' kept.
     ''' </summary>
-    Private Sub textFilePath_TextChanged(sender As Object, e As EventArgs) Handles txtFilePath.TextChanged
+    Private Sub txtFilePath_TextChanged(sender As Object, e As EventArgs) Handles txtFilePath.TextChanged
         If Not inBindForm Then
             ' Under Option Compare Text this comparison ignores case, so changing only the case of
             ' the file path rebuilds nothing.

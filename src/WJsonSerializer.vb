@@ -100,10 +100,8 @@ Public Class WJsonSerializer
     ''' </summary>
     Private Function dObj(ByVal reader As JsonReader) As ASObject
 
-        Dim insideArray As Boolean = False
         Dim o As New ASObject
         Dim fld As String = ""
-        Dim idx As Long = 0
 
         While reader.Read()
 
@@ -375,9 +373,7 @@ Public Class WJsonSerializer
     ''' </summary>
     Function SerializeColumns(dt As DataTable) As ASObject
 
-        Dim al As New ArrayList
         Dim dc As DataColumn
-        Dim isFirst As Boolean = True
         Dim obj As New ASObject
 
         For Each dc In dt.Columns
