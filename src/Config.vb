@@ -164,8 +164,8 @@ Public Class Config
             ' Must use the same Encrypt flag as the Decrypt call in New, or the saved password
             ' will not read back.
             setAppSetting(config, "WebDBPassword", u.Encrypt(webDBPassword, True))
-            ' This Boolean, and the two at 164 and 165, are passed as strings by implicit
-            ' conversion, so they are stored as "True" or "False".
+            ' This Boolean, and IncludeInactiveProjects and ArchiveInactiveProjects below, are
+            ' passed as strings by implicit conversion, so they are stored as "True" or "False".
             setAppSetting(config, "webDBEncryptConnectionString", webDBEncryptConnectionString)
             setAppSetting(config, "FilePath", filePath)
             setAppSetting(config, "LogPath", logPath)
@@ -278,8 +278,7 @@ Public Class Config
             ' writes an empty separator.
             If selectedClientOption = ClientOption.ID_NAME Then
                 Select Case clientFormat
-                    ' This literal has the same value as SEPARATOR_DASH.
-                    Case CLIENT_FORMAT_DASH : clientSeparator = "-"
+                    Case CLIENT_FORMAT_DASH : clientSeparator = SEPARATOR_DASH
                     Case CLIENT_FORMAT_SPACE : clientSeparator = SEPARATOR_SPACE
                     Case CLIENT_FORMAT_SPACE_DASH : clientSeparator = SEPARATOR_SPACE_DASH
                 End Select
@@ -299,7 +298,7 @@ Public Class Config
             End Select
             If selectedProjectOption = ProjectOption.NUMBER_NAME Then
                 Select Case projectFormat
-                    Case PROJECT_FORMAT_DASH : projectSeparator = "-"
+                    Case PROJECT_FORMAT_DASH : projectSeparator = SEPARATOR_DASH
                     Case PROJECT_FORMAT_SPACE : projectSeparator = SEPARATOR_SPACE
                     Case PROJECT_FORMAT_SPACE_DASH : projectSeparator = SEPARATOR_SPACE_DASH
                 End Select

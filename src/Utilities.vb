@@ -1305,7 +1305,7 @@ Partial Public Class Utilities
 
 #End Region
 
-#Region "XmlDocument Saftey"
+#Region "SQL Safety"
 
     'this function removes the possibility of an SQL injection attack on the parameters
     Public Function DBSafe(ByVal sParam As String) As String
