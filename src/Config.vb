@@ -221,8 +221,9 @@ Public Class Config
             ' Keeps only the text after the last backslash, so "C:\inetpub\dav" and "C:\inetpub\dav\"
             ' give "dav". A path with no backslash is kept whole, because LastIndexOf returns -1.
             If subFolderPath.Length > 0 Then
-                Dim index As Integer = subFolderPath.TrimEnd("\"c).LastIndexOf("\")
-                If index < subFolderPath.Length Then subFolderName = subFolderPath.TrimEnd("\"c).Substring(index + 1)
+                Dim trimmedPath As String = subFolderPath.TrimEnd("\"c)
+                Dim index As Integer = trimmedPath.LastIndexOf("\")
+                If index < trimmedPath.Length Then subFolderName = trimmedPath.Substring(index + 1)
             End If
             setAppSetting(webConfig, "SubFolderPath", subFolderName)
             ' The server's flag has the opposite meaning, so the value is negated.
