@@ -65,6 +65,13 @@ Public Class JobTests
         Return Path.Combine({config.filePath}.Concat(parts).ToArray)
     End Function
 
+    Private Sub nameFoldersBy(clientFolder As String, clientFormat As String, projectFolder As String, projectFormat As String)
+        config.clientFolder = clientFolder
+        config.clientFormat = clientFormat
+        config.projectFolder = projectFolder
+        config.projectFormat = projectFormat
+    End Sub
+
     Private Sub conversion_ErrorEvent(msg As String) Handles conversion.ErrorEvent
         errors.Add(msg)
     End Sub
@@ -172,10 +179,7 @@ Public Class JobTests
     <InlineData("Client ID and Name", "Client ID Name", "Project Number and Name", "Project Number Name", True, "archive\C1 North & Sons\P200 Old Yard")>
     <InlineData("Not used", "", "Project Number and Name", "Project Number - Name", False, "active\P200 - Old Yard")>
     Public Sub ProjectPathFollowsTheFolderOptions(clientFolder As String, clientFormat As String, projectFolder As String, projectFormat As String, archive As Boolean, expected As String)
-        config.clientFolder = clientFolder
-        config.clientFormat = clientFormat
-        config.projectFolder = projectFolder
-        config.projectFormat = projectFormat
+        nameFoldersBy(clientFolder, clientFormat, projectFolder, projectFormat)
         config.archiveInactiveProjects = archive
         conversion.startConversion()
         Assert.Equal(stored(expected) & "\", CStr(service.Row(100, "folders", "FolderKey", 3)("WebDavPath")))
@@ -199,10 +203,7 @@ Public Class JobTests
     ''' </summary>
     <Fact>
     Public Sub VerifyFolderAndFileNames()
-        config.clientFolder = Config.CLIENT_FOLDER_ID_NAME
-        config.clientFormat = Config.CLIENT_FORMAT_DASH
-        config.projectFolder = Config.PROJECT_FOLDER_NUMBER_NAME
-        config.projectFormat = Config.PROJECT_FORMAT_DASH
+        nameFoldersBy(Config.CLIENT_FOLDER_ID_NAME, Config.CLIENT_FORMAT_DASH, Config.PROJECT_FOLDER_NUMBER_NAME, Config.PROJECT_FORMAT_DASH)
         Dim project As String = onDisk("active", "C1-North & Sons", "P100-Towr")
         Directory.CreateDirectory(Path.Combine(project, "R&D"))
         File.WriteAllText(Path.Combine(project, "R&D", "a#b.txt"), "")
@@ -225,10 +226,7 @@ Public Class JobTests
     ''' </summary>
     <Fact>
     Public Sub VerifyKeepsNamesThatHoldTheSeparator()
-        config.clientFolder = Config.CLIENT_FOLDER_ID_NAME
-        config.clientFormat = Config.CLIENT_FORMAT_SPACE
-        config.projectFolder = Config.PROJECT_FOLDER_NUMBER_NAME
-        config.projectFormat = Config.PROJECT_FORMAT_SPACE
+        nameFoldersBy(Config.CLIENT_FOLDER_ID_NAME, Config.CLIENT_FORMAT_SPACE, Config.PROJECT_FOLDER_NUMBER_NAME, Config.PROJECT_FORMAT_SPACE)
         Dim project As String = onDisk("archive", "C1 North _and_ Sons", "P200 Old Yard")
         Directory.CreateDirectory(project)
         File.WriteAllText(Path.Combine(project, "a.txt"), "")
